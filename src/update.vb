@@ -1,0 +1,42 @@
+Public Class update
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Timer1.Start()
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Timer1.Stop()
+        Dim strArgs() As String
+
+        strArgs = System.Environment.GetCommandLineArgs()
+        If strArgs.Length < 2 OrElse strArgs(1) = Nothing Then
+            MsgBox("Please dont run this manually, FirePanel XP requires this for updates.")
+            Me.Close()
+        Else
+            Dim myWebClient As Net.WebClient
+            myWebClient = New Net.WebClient()
+            myWebClient.DownloadFile(strArgs(1), (System.Environment.CurrentDirectory.ToString & "/FirePanelXP.exe"))
+            MsgBox("Update Successful")
+        End If
+        Timer2.Enabled = True
+        Timer2.Start()
+    End Sub
+
+    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
+        Timer2.Enabled = False
+        Dim FirePanelXP As New System.Diagnostics.Process
+        System.Diagnostics.Process.Start("FirePanelXP.exe")
+        Me.Close()
+    End Sub
+
+End Class
