@@ -22,11 +22,16 @@ Public Class update
         If strArgs.Length < 2 OrElse strArgs(1) = Nothing Then
             MsgBox("Please dont run this manually, FirePanel XP requires this for updates.")
             Me.Close()
+            Exit Sub
         Else
             Dim myWebClient As Net.WebClient
             myWebClient = New Net.WebClient()
-            myWebClient.DownloadFile(strArgs(1), (System.Environment.CurrentDirectory.ToString & "/FirePanelXP.exe"))
-            MsgBox("Update Successful")
+            Try
+                IO.File.WriteAllBytes(System.Environment.CurrentDirectory.ToString & "/FirePanelXP.exe", myWebClient.DownloadData(strArgs(1)))
+                MsgBox("Update Successful")
+            Catch ex As Net.WebException
+                MsgBox("Update Failed: " & ex.Message)
+            End Try
         End If
         Timer2.Enabled = True
         Timer2.Start()

@@ -42,6 +42,11 @@ Public Class UpdaterTests
         Dim log = Path.Combine(folder, "FirePanelXP.log")
         Threading.SpinWait.SpinUntil(Function() File.Exists(log), 10000)
         Assert.Equal("FirePanelXP started", File.ReadAllText(log).Trim())
+        'With the server gone the download fails: the version in place is kept and started again.
+        RunUpdater(folder, address & "FirePanelXP.exe")
+        Assert.Equal(newVersion, File.ReadAllBytes(Path.Combine(folder, "FirePanelXP.exe")))
+        Threading.SpinWait.SpinUntil(Function() File.ReadAllLines(log).Length = 2, 10000)
+        Assert.Equal(2, File.ReadAllLines(log).Length)
     End Sub
 
     <Fact>
