@@ -27,7 +27,7 @@ Public Class update
             Dim myWebClient As Net.WebClient
             myWebClient = New Net.WebClient()
             Try
-                IO.File.WriteAllBytes(System.Environment.CurrentDirectory.ToString & "/FirePanelXP.exe", myWebClient.DownloadData(strArgs(1)))
+                IO.File.WriteAllBytes(System.Environment.CurrentDirectory & "/FirePanelXP.exe", myWebClient.DownloadData(strArgs(1)))
                 MsgBox("Update Successful")
             Catch ex As Net.WebException
                 MsgBox("Update Failed: " & ex.Message)
@@ -39,7 +39,6 @@ Public Class update
 
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Timer2.Enabled = False
-        Dim FirePanelXP As New System.Diagnostics.Process
         System.Diagnostics.Process.Start("FirePanelXP.exe")
         Me.Close()
     End Sub
